@@ -29,13 +29,18 @@ Public Class LabelCheckboxComboTests
         Return Panel(control).Controls.OfType(Of Panel)().Select(Function(p) p.Bounds).ToArray
     End Function
 
+    ' Every row's label "etiquetaN", checkboxes and two combos, and the lines between them.
+    Private Shared Sub VerificarGrilla(ByVal control As LabelCheckboxCombo.LabelCheckboxCombo, ByVal filas As Integer, ByVal columnas As Integer)
+        Assert.Equal(Enumerable.Range(1, filas).Select(Function(j) "etiqueta" & j), Etiquetas(control).Select(Function(l) l.Text))
+        Assert.Equal(filas * columnas, Panel(control).Controls.OfType(Of CheckBox)().Count)
+        Assert.Equal(filas * 2, Panel(control).Controls.OfType(Of ComboBox)().Count)
+        Assert.Equal(filas - 1 + columnas - 1, Lineas(control).Length)
+    End Sub
+
     <Fact>
     Public Sub MuestraLaGrilla()
         Dim control = Hospedar()
-        Assert.Equal(Enumerable.Range(1, 8).Select(Function(j) "etiqueta" & j), Etiquetas(control).Select(Function(l) l.Text))
-        Assert.Equal(8 * 6, Panel(control).Controls.OfType(Of CheckBox)().Count)
-        Assert.Equal(8 * 2, Panel(control).Controls.OfType(Of ComboBox)().Count)
-        Assert.Equal(5 + 7, Lineas(control).Length)
+        VerificarGrilla(control, 8, 6)
         Assert.Same(Panel(control), control.checkboxAt(8, 6).Parent)
         Assert.Same(Panel(control), control.comboBoxAt(8, 2).Parent)
     End Sub
@@ -45,10 +50,7 @@ Public Class LabelCheckboxComboTests
         Dim control = Hospedar()
         control.Filas = 3
         control.Columnas = 4
-        Assert.Equal(3, Etiquetas(control).Length)
-        Assert.Equal(3 * 4, Panel(control).Controls.OfType(Of CheckBox)().Count)
-        Assert.Equal(3 * 2, Panel(control).Controls.OfType(Of ComboBox)().Count)
-        Assert.Equal(3 + 2, Lineas(control).Length)
+        VerificarGrilla(control, 3, 4)
         Assert.NotNull(control.checkboxAt(3, 4))
         Assert.Null(control.checkboxAt(4, 1))
         Assert.Null(control.checkboxAt(3, 5))
