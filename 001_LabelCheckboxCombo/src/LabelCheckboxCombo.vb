@@ -202,9 +202,8 @@ Public Class LabelCheckboxCombo
             etiqColor = value
 
             ' Outside designer mode only the value is stored, and labels created later pick it up
-            ' in CrearEtiqueta. In designer mode every label must already exist, or the loop fails
-            ' on Nothing.
-            If designerMode Then
+            ' in CrearEtiqueta. Before Load too, as no label exists yet, and Load applies it.
+            If designerMode And Created Then
                 Dim i As Integer
                 For i = 1 To numFilas
                     etiquetas(i).ForeColor = etiqColor
@@ -221,7 +220,7 @@ Public Class LabelCheckboxCombo
         Set(ByVal value As System.Drawing.Color)
             etiqFondo = value
 
-            If designerMode Then
+            If designerMode And Created Then
                 Dim i As Integer
                 For i = 1 To numFilas
                     etiquetas(i).BackColor = etiqFondo
@@ -238,7 +237,7 @@ Public Class LabelCheckboxCombo
         Set(ByVal value As System.Drawing.Font)
             etiqFont = value
 
-            If designerMode Then
+            If designerMode And Created Then
                 Dim i As Integer
                 For i = 1 To numFilas
                     etiquetas(i).Font = etiqFont
@@ -255,7 +254,7 @@ Public Class LabelCheckboxCombo
         Set(ByVal value As System.Drawing.Size)
             etiqSize = value
 
-            If designerMode Then
+            If designerMode And Created Then
                 Dim i As Integer
                 For i = 1 To numFilas
                     etiquetas(i).Size = etiqSize
@@ -273,9 +272,8 @@ Public Class LabelCheckboxCombo
         Set(ByVal value As System.Drawing.Size)
             comboSize = value
 
-            ' Assumes both combos of every row exist, which holds only in designer mode after Load
-            ' or Recrear.
-            If designerMode Then
+            ' Both combos of every row exist in designer mode once Load has run.
+            If designerMode And Created Then
                 Dim i As Integer
                 For i = 1 To numFilas
                     comboBoxes(i, 1).Size = comboSize
@@ -347,8 +345,9 @@ Public Class LabelCheckboxCombo
         Dim i As Integer, j As Integer
         Dim laSeparacionH As Integer, laSeparacionV As Integer, posY As Integer, posX As Integer, elLargo As Integer, elAlto As Integer
 
-        ' Outside designer mode some cells may be Nothing, so only the lines, which always exist,
-        ' are moved.
+        ' Before Load nothing may exist yet: Load places everything from the fields. After it,
+        ' outside designer mode some cells may be Nothing, so only the lines are moved.
+        If Not Created Then Return
         If designerMode Then
 
             For j = 1 To numFilas

@@ -95,6 +95,27 @@ Public Class LabelCheckboxComboTests
     End Sub
 
     <Fact>
+    Public Sub PropiedadesFijadasAntesDeLoadSeAplicanAlCargar()
+        ' As a form's initialization code does: set first, then added and shown.
+        Dim control As New LabelCheckboxCombo.LabelCheckboxCombo
+        control.SeparacionHorizontal = 50
+        control.OrigenCombo = New Point(460, 5)
+        control.EtiquetaColor = Color.Red
+        control.EtiquetaFondo = Color.Yellow
+        control.EtiquetaSize = New Size(100, 20)
+        control.ComboBoxSize = New Size(60, 21)
+        forma.Controls.Add(control)
+        forma.Show()
+        VerificarGrilla(control, 8, 6)
+        Assert.Equal(New Point(50 * 2 + 140, 25 + 2), control.checkboxAt(2, 3).Location)
+        Assert.Equal(New Point(50 + 460, 25 + 5), control.comboBoxAt(2, 2).Location)
+        Assert.All(Etiquetas(control), Sub(l) Assert.Equal(New Size(100, 20), l.Size))
+        Assert.Equal(Color.Red, Etiquetas(control)(0).ForeColor)
+        Assert.Equal(Color.Yellow, Etiquetas(control)(0).BackColor)
+        Assert.All(Panel(control).Controls.OfType(Of ComboBox)(), Sub(c) Assert.Equal(60, c.Width))
+    End Sub
+
+    <Fact>
     Public Sub FueraDeModoDesignerSeLlenaBajoDemanda()
         Dim control = Hospedar(False)
         Assert.Equal(5 + 7, Panel(control).Controls.Count)

@@ -123,7 +123,11 @@ Public Class Form1
         End Try
         If correr Then
             DataStr = AsciiEncoding.GetString(objData)
-            numeroreturn = compara(VersionReal, DataStr)
+            Try
+                numeroreturn = compara(VersionReal, DataStr)
+            Catch ex As Exception
+                ' A file that can't be read as a version offers no newer one.
+            End Try
             If numeroreturn < 0 Then
                 correcto = True
             End If
@@ -151,10 +155,13 @@ Public Class Form1
         ' triggered or not; used when a file read is finished.
         Dim readException As Boolean
         Dim objStream As Stream
-        ' Show start of transfer; disable the download button.
-        Me.Label1.Text = "Descargando " & archivoRemoto & "..." & vbCrLf _
-            & "Si desea cancelar esta operación, cierre la ventana."
-        Me.Button1.Enabled = False
+        ' Show start of transfer; disable the download button. This runs on its own thread, so
+        ' the controls are changed through Invoke, on the form's thread.
+        Me.Invoke(Sub()
+            Me.Label1.Text = "Descargando " & archivoRemoto & "..." & vbCrLf _
+                & "Si desea cancelar esta operación, cierre la ventana."
+            Me.Button1.Enabled = False
+        End Sub)
         ' Before opening a stream to download the new file, 
         ' try to delete any existing copy inside the current 
         ' directory. Any exception thrown here is caught 
@@ -194,10 +201,12 @@ Public Class Form1
                 ' read so far from file
                 totalReceived += Bytesread
                 ' Show the download progress.
-                Me.Label2.Text = "Bytes leídos: " & _
-                    Format(totalReceived, "#,###")
+                Me.Invoke(Sub()
+                    Me.Label2.Text = "Bytes leídos: " & _
+                        Format(totalReceived, "#,###")
 
-                Me.Refresh()
+                    Me.Refresh()
+                End Sub)
                 System.Threading.Thread.Sleep(250)
                 ' Read the next buffer over from the server
                 Bytesread = objBinaryReader.Read(receiveBuffer, _
@@ -224,31 +233,35 @@ Public Class Form1
         If Not objStream Is Nothing Then
             objStream.Close()
         End If
-        If readException = False Then
-            ' if there was no problem while downloading the
-            ' file, do the following:
-            Me.Label1.Text = "Archivo descargado."
-            Me.Button1.Visible = False
-            If standAlone Then
-                Me.Button2.Visible = True
-            Else
-                If correInstalador = "1" Then
-                    Dim pathToFile As String
-                    pathToFile = System.Environment.CurrentDirectory() + "\" & archivoRemoto
-                    System.Diagnostics.Process.Start(pathToFile)
+        Me.Invoke(Sub()
+            If readException = False Then
+                ' if there was no problem while downloading the
+                ' file, do the following:
+                Me.Label1.Text = "Archivo descargado."
+                Me.Button1.Visible = False
+                If standAlone Then
+                    Me.Button2.Visible = True
+                Else
+                    If correInstalador = "1" Then
+                        Dim pathToFile As String
+                        pathToFile = System.Environment.CurrentDirectory() + "\" & archivoRemoto
+                        System.Diagnostics.Process.Start(pathToFile)
+                    End If
                 End If
+            Else
+                ' if there was a problem downloading the file,
+                ' do the following instead:
+                Me.Label1.Text = "Ocurrió un problema descargando de Internet. " & _
+                    "Revise su conexión e intente de nuevo."
+                Me.Button1.Enabled = True
             End If
-        Else
-            ' if there was a problem downloading the file,
-            ' do the following instead:
-            Me.Label1.Text = "Ocurrió un problema descargando de Internet. " & _
-                "Revise su conexión e intente de nuevo."
-            Me.Button1.Enabled = True
-        End If
+        End Sub)
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         myThread = New System.Threading.Thread(AddressOf Me.descargaArchivo)
+        ' Closing the window cancels the download, as the form says, and ends the program.
+        myThread.IsBackground = True
         myThread.Start()
     End Sub
 
@@ -270,15 +283,15 @@ Public Class Form1
 
         version2 = cadena2.Split(separates)
 
-        juntas1 = version1(0) _
-            + Format(CInt(version1(1)), "00") _
-            + Format(CInt(version1(2)), "00") _
-            + version1(3)
+        juntas1 = Format(CInt(version1(0)), "00000") _
+            + Format(CInt(version1(1)), "00000") _
+            + Format(CInt(version1(2)), "00000") _
+            + Format(CInt(version1(3)), "00000")
 
-        juntas2 = version2(0) _
-            + Format(CInt(version2(1)), "00") _
-            + Format(CInt(version2(2)), "00") _
-            + version2(3)
+        juntas2 = Format(CInt(version2(0)), "00000") _
+            + Format(CInt(version2(1)), "00000") _
+            + Format(CInt(version2(2)), "00000") _
+            + Format(CInt(version2(3)), "00000")
 
         If juntas1 > juntas2 Then
             Return 1

@@ -16,6 +16,7 @@ Public Class Form1Tests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Control.CheckForIllegalCrossThreadCalls = False
         formas.ForEach(Sub(f) f.Dispose())
         Environment.CurrentDirectory = carpetaAnterior
         Directory.Delete(carpeta, True)
@@ -86,6 +87,14 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub VersionIlegibleNoOfreceDescargar()
+        Dim forma = Crear(instalado, True)
+        Fijar(forma, "archivoVersion", "version-incompleta.txt")
+        Llamar(forma, "Timer1_Tick", forma, EventArgs.Empty)
+        Assert.False(forma.Controls("Button1").Visible)
+    End Sub
+
+    <Fact>
     Public Sub SinConexion()
         Dim proxy = WebRequest.DefaultWebProxy
         ' A proxy on a closed port of this machine.
@@ -105,8 +114,13 @@ Public Class Form1Tests
     <Fact>
     Public Sub LlamadoConUnoDescargaYCorreElInstalador()
         Dim forma = Crear(instalado, correInstalador:="1")
+        ' The download thread must leave the controls to the form's own thread.
+        Control.CheckForIllegalCrossThreadCalls = True
         Llamar(forma, "Button1_Click", forma, EventArgs.Empty)
-        DirectCast(GetType(DescargaNuevaVersion.Form1).GetField("myThread", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(forma), Threading.Thread).Join()
+        Dim hilo = DirectCast(GetType(DescargaNuevaVersion.Form1).GetField("myThread", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(forma), Threading.Thread)
+        Do While hilo.IsAlive
+            Application.DoEvents()
+        Loop
         Assert.Equal("Archivo descargado.", Texto(forma, "Label1"))
         Assert.Equal("Bytes leídos: " & Format(New FileInfo("Instalador.exe").Length, "#,###"), Texto(forma, "Label2"))
         Assert.False(forma.Controls("Button1").Visible)
@@ -140,9 +154,13 @@ Public Class Form1Tests
             Assert.Equal(-1, Llamar(forma, "compara", "1.0.0.0", "1.0.0.1"))
             Assert.Equal(1, Llamar(forma, "compara", "2.0.0.0", "1.9.9.9"))
             Assert.Equal(0, Llamar(forma, "compara", "1.2.3.4", "1.2.3.4"))
-            ' Minor and build are padded to two digits, so 1.2 is older than 1.10.
+            ' Each part counts by its value, so 1.2 is older than 1.10.
             Assert.Equal(-1, Llamar(forma, "compara", "1.2.0.0", "1.10.0.0"))
             Assert.Equal(1, Llamar(forma, "compara", "1.0.10.0", "1.0.9.0"))
+            ' A version file's line end is no part of the version.
+            Assert.Equal(-1, Llamar(forma, "compara", "1.0.0.9", "1.0.0.10"))
+            Assert.Equal(-1, Llamar(forma, "compara", "9.0.0.0", "10.0.0.0"))
+            Assert.Equal(0, Llamar(forma, "compara", "1.1.0.0", "1.1.0.0" & vbCrLf))
         End Using
     End Sub
 
