@@ -2,6 +2,7 @@ Public Class LabelCheckboxComboTests
     Implements IDisposable
 
     Private forma As New Form
+    Private ReadOnly fuente As New Font(FontFamily.GenericSansSerif, 8)
 
     ' Hosts the control on a shown Form, as a program does, so that its Load runs.
     Private Function Hospedar(Optional ByVal modoDesigner As Boolean = True) As LabelCheckboxCombo.LabelCheckboxCombo
@@ -76,15 +77,17 @@ Public Class LabelCheckboxComboTests
         Assert.Equal(Lineas(control), movidas)
     End Sub
 
-    <Fact>
-    Public Sub EstiloSeAplicaATodasLasEtiquetasYCombos()
-        Dim control = Hospedar()
-        Dim fuente As New Font(FontFamily.GenericSansSerif, 8)
+    ' One style for the labels and combos, set through the control's properties.
+    Private Sub FijarEstilo(ByVal control As LabelCheckboxCombo.LabelCheckboxCombo)
         control.EtiquetaColor = Color.Red
         control.EtiquetaFondo = Color.Yellow
         control.EtiquetaFuente = fuente
         control.EtiquetaSize = New Size(100, 20)
         control.ComboBoxSize = New Size(60, 21)
+    End Sub
+
+    ' That style on every label and combo.
+    Private Sub VerificarEstilo(ByVal control As LabelCheckboxCombo.LabelCheckboxCombo)
         Assert.All(Etiquetas(control), Sub(l)
                                            Assert.Equal(Color.Red, l.ForeColor)
                                            Assert.Equal(Color.Yellow, l.BackColor)
@@ -95,24 +98,25 @@ Public Class LabelCheckboxComboTests
     End Sub
 
     <Fact>
+    Public Sub EstiloSeAplicaATodasLasEtiquetasYCombos()
+        Dim control = Hospedar()
+        FijarEstilo(control)
+        VerificarEstilo(control)
+    End Sub
+
+    <Fact>
     Public Sub PropiedadesFijadasAntesDeLoadSeAplicanAlCargar()
         ' As a form's initialization code does: set first, then added and shown.
         Dim control As New LabelCheckboxCombo.LabelCheckboxCombo
         control.SeparacionHorizontal = 50
         control.OrigenCombo = New Point(460, 5)
-        control.EtiquetaColor = Color.Red
-        control.EtiquetaFondo = Color.Yellow
-        control.EtiquetaSize = New Size(100, 20)
-        control.ComboBoxSize = New Size(60, 21)
+        FijarEstilo(control)
         forma.Controls.Add(control)
         forma.Show()
         VerificarGrilla(control, 8, 6)
         Assert.Equal(New Point(50 * 2 + 140, 25 + 2), control.checkboxAt(2, 3).Location)
         Assert.Equal(New Point(50 + 460, 25 + 5), control.comboBoxAt(2, 2).Location)
-        Assert.All(Etiquetas(control), Sub(l) Assert.Equal(New Size(100, 20), l.Size))
-        Assert.Equal(Color.Red, Etiquetas(control)(0).ForeColor)
-        Assert.Equal(Color.Yellow, Etiquetas(control)(0).BackColor)
-        Assert.All(Panel(control).Controls.OfType(Of ComboBox)(), Sub(c) Assert.Equal(60, c.Width))
+        VerificarEstilo(control)
     End Sub
 
     <Fact>

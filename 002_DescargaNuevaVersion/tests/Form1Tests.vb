@@ -157,9 +157,9 @@ Public Class Form1Tests
             ' Each part counts by its value, so 1.2 is older than 1.10.
             Assert.Equal(-1, Llamar(forma, "compara", "1.2.0.0", "1.10.0.0"))
             Assert.Equal(1, Llamar(forma, "compara", "1.0.10.0", "1.0.9.0"))
-            ' A version file's line end is no part of the version.
             Assert.Equal(-1, Llamar(forma, "compara", "1.0.0.9", "1.0.0.10"))
             Assert.Equal(-1, Llamar(forma, "compara", "9.0.0.0", "10.0.0.0"))
+            ' A version file's line end is no part of the version.
             Assert.Equal(0, Llamar(forma, "compara", "1.1.0.0", "1.1.0.0" & vbCrLf))
         End Using
     End Sub
