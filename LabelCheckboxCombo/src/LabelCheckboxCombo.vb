@@ -29,21 +29,21 @@ Public Class LabelCheckboxCombo
     Private designerMode As Boolean = True
 
     'OBJETOS A USAR
-    Private checkboxes(8, 6) As CheckBox
+    Private checkboxes(numInicialFilas, numInicialCol) As CheckBox
     Private separacionX As Integer = 40, separacionY As Integer = 25
 
     'Origen
     Private comienzoCheckBoxes As Point = New Point(140, 2)
     Private checkboxSize As Size = New Size(12, 24)
-    Private panelesV(6) As Panel
-    Private panelesH(8) As Panel
+    Private panelesV(numInicialCol) As Panel
+    Private panelesH(numInicialFilas) As Panel
 
     'Combo
-    Private comboBoxes(8, 2) As ComboBox, separacionXCombo As Integer = 50
+    Private comboBoxes(numInicialFilas, 2) As ComboBox, separacionXCombo As Integer = 50
     Private comienzoCombo As Point = New Point(380, 3), comboSize As Size = New Size(48, 21)
 
     'Etiquetas
-    Private etiquetas(8) As Label, comienzoEtiq As Point = New Point(5, 5), etiqSize As Size = New Size(128, 16)
+    Private etiquetas(numInicialFilas) As Label, comienzoEtiq As Point = New Point(5, 5), etiqSize As Size = New Size(128, 16)
     Private etiqFont As Font = New Font("Microsoft Sans Serif", 10, FontStyle.Regular), etiqColor As System.Drawing.Color = System.Drawing.SystemColors.ControlText, etiqFondo As System.Drawing.Color = System.Drawing.SystemColors.Control
 
     ''' <summary>
