@@ -98,7 +98,6 @@ Public Class Form1
         Dim AsciiEncoding As New ASCIIEncoding
         Dim RealName As System.Reflection.AssemblyName
         Dim VersionReal As String
-        Dim VersionActual As String
         Dim correr As Boolean
         Dim numeroreturn As Integer
         Try
@@ -277,7 +276,6 @@ Public Class Form1
         Dim version2() As String
         Dim juntas1 As String
         Dim juntas2 As String
-        Dim va1, va2 As Integer
 
         version1 = cadena1.Split(separates)
 
